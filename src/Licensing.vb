@@ -56,7 +56,7 @@ Module Licensing
                 End Using
 
 
-                Dim barcodeReader = New BarcodeReader With {.AutoRotate = True, .TryHarder = True}
+                Dim barcodeReader = New BarcodeReader With {.AutoRotate = True, .Options = New Common.DecodingOptions With {.TryHarder = True}}
                 Dim barcodeBitmap As Bitmap = bmWork
                 Dim textResult = barcodeReader.Decode(barcodeBitmap)
                 Dim ResultText As String
