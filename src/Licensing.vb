@@ -112,4 +112,14 @@ Module Licensing
 
     End Function
 
+    ''' <summary>The commands' licence check: without an active licence, frmInfo opens as a dialog.</summary>
+    Function CheckOrShowInfo(ByVal app As Autodesk.Revit.UI.UIApplication) As Boolean
+        CheckL()
+        If Not ActiveLic Then
+            frmInfo.Rvtapp = app
+            Call New frmInfo().ShowDialog()
+        End If
+        Return ActiveLic
+    End Function
+
 End Module

@@ -13,12 +13,7 @@ Public Class cmdWMAssignCommand
     Public Function Execute(commandData As ExternalCommandData, ByRef message As String, elements As ElementSet) As Result _
     Implements IExternalCommand.Execute
 
-        Licensing.CheckL()
-        If Not Licensing.ActiveLic Then
-            frmInfo.Rvtapp = commandData.Application
-            Call New frmInfo().ShowDialog()
-            If Not Licensing.ActiveLic Then Return Result.Cancelled
-        End If
+        If Not Licensing.CheckOrShowInfo(commandData.Application) Then Return Result.Cancelled
 
         Dim uidoc As UIDocument = commandData.Application.ActiveUIDocument
         Dim ids As ICollection(Of ElementId) = uidoc.Selection.GetElementIds()
