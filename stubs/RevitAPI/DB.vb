@@ -114,7 +114,6 @@ Namespace Autodesk.Revit.DB
 
     Public Enum TransactionStatus
         Started = 1
-        RolledBack = 2
         Committed = 3
     End Enum
 

@@ -7,7 +7,6 @@ Imports System.Windows.Forms
 Namespace Autodesk.Revit.UI
 
     Public Enum TaskDialogResult
-        None = 0
         Close = 8
         CommandLink1 = 1001
         CommandLink2 = 1002
