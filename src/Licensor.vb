@@ -56,15 +56,15 @@ Public Class Licensor
             Dim total As Integer = ((bmap.Width * bmap.Height) - 1)
             Dim used(total) As Boolean
             Dim thePicker As New Random(666)
-            Dim AnEmoji As Integer
+            Dim targetIndex As Integer
 
             Dim sourceIndex As Integer = 0
             Do While sourceIndex < total
-                AnEmoji = thePicker.Next(0, total)
-                If Not used(AnEmoji) Then
-                    Encryption.swap(bmap, sourceIndex, AnEmoji)
+                targetIndex = thePicker.Next(0, total)
+                If Not used(targetIndex) Then
+                    Encryption.swap(bmap, sourceIndex, targetIndex)
                     used(sourceIndex) = True
-                    used(AnEmoji) = True
+                    used(targetIndex) = True
                     Do
                         sourceIndex = sourceIndex + 1
                     Loop While sourceIndex < total AndAlso used(sourceIndex)
